@@ -55,6 +55,7 @@ Public Class MakerClass
             Next
         Next
         start = False
+        Kouho.Clear()
     End Sub
 
     ''' <summary>
@@ -208,10 +209,13 @@ Public Class MakerClass
             Block(ox, oy).RightLine = True
             Block(ox, oy).TopLine = True
             Block(ox, oy).BottomLine = True
-            Dim fk2 As New KouhoClass
-            fk2.x = nx
-            fk2.y = ny
-            Kouho.Remove(fk2)
+            ' The cell stepped back to closes its side toward it, so it cannot pass for a step back later.
+            If nx > ox Then Block(nx, ny).LeftLine = True
+            If nx < ox Then Block(nx, ny).RightLine = True
+            If ny > oy Then Block(nx, ny).TopLine = True
+            If ny < oy Then Block(nx, ny).BottomLine = True
+            ' The cell left behind is no longer a candidate to grow the maze from.
+            Kouho.RemoveAll(Function(k) k.x = ox And k.y = oy)
         End If
         '2つの変更する部分を描画
         Block(nx, ny).draw()
