@@ -121,6 +121,8 @@ Public Class Form1
 
    
     Private Sub LoadMaze_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LoadMaze.Click
+        ' The file is read into a fresh grid, so a load that fails leaves the current maze as it was.
+        Dim current As MakerClass = maker
         Try
             OpenFileDialog1.InitialDirectory = ".\maze"
             Dim strLine As String
@@ -129,7 +131,9 @@ Public Class Form1
                 Dim filename As String = OpenFileDialog1.FileName
                 ' A missing file ends the load without redrawing.
                 If Not IO.File.Exists(filename) Then Exit Sub
-                Dim sr As New IO.StreamReader(filename, System.Text.Encoding.Default)
+                Using sr As New IO.StreamReader(filename, System.Text.Encoding.Default)
+                maker = New MakerClass()
+                maker.Initialize()
                 ' Must mirror SaveMaze exactly: 64 x 48 cells with five lines each (status, top,
                 ' bottom, left, right), 3072 cells and 15360 lines, then five lines for ox, oy,
                 ' nx, ny and start.
@@ -137,7 +141,7 @@ Public Class Form1
                     For j As Integer = 0 To 47
                         strLine = sr.ReadLine()
                         ' Each string is converted implicitly to the field's type; text that fails
-                        ' to convert throws, and the empty Catch ends the load with no message.
+                        ' to convert, or a missing line, throws, and the Catch says so.
                         maker.Block(i, j).status = strLine
                         strLine = sr.ReadLine()
                         maker.Block(i, j).TopLine = strLine
@@ -161,13 +165,14 @@ Public Class Form1
                 strLine = sr.ReadLine()
                 maker.start = strLine
 
-                sr.Close()
+                End Using
             End If
             ' Runs even when the dialog is cancelled.
             maker.DrawBlocks()
 
         Catch ex As Exception
-
+            maker = current
+            MsgBox("迷路ファイル" + OpenFileDialog1.FileName + "を読み込めません")
         End Try
     End Sub
 

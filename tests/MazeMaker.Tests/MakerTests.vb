@@ -119,4 +119,32 @@ Public Class MakerTests
         maker.DrawBlocks()
         Assert.Equal(Color.Blue.ToArgb(), Pixel(1, 5))
     End Sub
+
+    <Fact>
+    Public Sub OpeningABadFileSaysSoAndKeepsTheMaze()
+        ' The first half of the cells are walls, then a line that is not a number.
+        Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "bad.maz")
+        Dim lines As New List(Of String)
+        For i As Integer = 0 To 31 * 48 - 1
+            lines.AddRange({"9", "True", "True", "True", "True"})
+        Next
+        lines.Add("X")
+        IO.File.WriteAllLines(file, lines)
+        Dim shown As New List(Of String)
+        ' Confirms the open dialog, then the message box, while each is shown.
+        Dim keys As New Timer With {.Interval = 500}
+        AddHandler keys.Tick, Sub()
+                                  Dim top As Form = Application.OpenForms(Application.OpenForms.Count - 1)
+                                  shown.Add(top.Text)
+                                  top.AcceptButton.PerformClick()
+                              End Sub
+        form.OpenFileDialog1.FileName = file
+        keys.Start()
+        form.LoadMaze.PerformClick()
+        keys.Stop()
+        Assert.Equal(2, shown.Count)
+        form.TrueLineChange.PerformClick()
+        form.TrueLineChange.PerformClick()
+        Assert.Equal(Color.White.ToArgb(), Pixel(1, 1))
+    End Sub
 End Class
