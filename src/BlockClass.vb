@@ -45,11 +45,9 @@ Public Class BlockClass
     End Sub
     Public Function DrawToPos(ByVal _Draw As Integer) As Integer
 
-        ' Integer conversions round to nearest, ties to even. Subtracting half a cell makes this
-        ' act like flooring, e.g. 20 - 6.5 = 13.5 rounds to 14, and 14 / 13 rounds to 1.
-        _Draw = _Draw - 6.5
-        Dim _POS As Integer = _Draw / BLOCKSIZE
-        ' Points near the left or top edge give negative results and become 0.
+        ' Integer division floors non-negative pixels, e.g. 20 \ 13 = 1 and 13 \ 13 = 1.
+        Dim _POS As Integer = _Draw \ BLOCKSIZE
+        ' Points past the left or top edge give 0 or less, and become 0.
         If _POS < 0 Then _POS = 0
 
         Return _POS
