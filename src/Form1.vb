@@ -74,6 +74,7 @@ Public Class Form1
         Dim res As DialogResult = OpenFileDialog1.ShowDialog()
         If res = DialogResult.OK Then
             Dim myfile As String = OpenFileDialog1.FileName
+            If BackGraundImage IsNot Nothing Then BackGraundImage.Dispose()
             BackGraundImage = Image.FromFile(myfile)
             ' Status 0 means no picture loaded; the display toggle only switches between 1 and 2.
             BackGraundStatus = 1
@@ -113,7 +114,9 @@ Public Class Form1
 
     Private Sub PrintDocument1_PrintPage(ByVal sender As System.Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocument1.PrintPage
         e.Graphics.DrawImage(PictureBox1.Image, 10, 10)
-        e.Graphics.DrawString("By MazeMaker (Taro Yamada)", New Font("MS UI Gothic", 12), Brushes.Black, 600, 700)
+        Using captionFont As New Font("MS UI Gothic", 12)
+            e.Graphics.DrawString("By MazeMaker (Taro Yamada)", captionFont, Brushes.Black, 600, 700)
+        End Using
         ' The whole maze fits on one page.
         e.HasMorePages = False
     End Sub
@@ -225,7 +228,7 @@ Public Class Form1
 
         Dim res As DialogResult = SaveFileDialog1.ShowDialog()
         If res = DialogResult.OK Then
-            PictureBox1.Image.Save(SaveFileDialog1.FileName)
+            PictureBox1.Image.Save(SaveFileDialog1.FileName, Imaging.ImageFormat.Jpeg)
         End If
 
 

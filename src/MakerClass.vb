@@ -88,8 +88,10 @@ Public Class MakerClass
             ia.SetColorMatrix(cm)
 
             Form1.g.DrawImage(Form1.BackGraundImage, drawingRect, 0, 0, Form1.BackGraundImage.Width, Form1.BackGraundImage.Height, GraphicsUnit.Pixel, ia)
+            ia.Dispose()
 
             '背景の情報
+            If Form1.BackGraundImage2 IsNot Nothing Then Form1.BackGraundImage2.Dispose()
             Form1.BackGraundImage2 = Form1.PictureBox1.Image.Clone
 
         End If
