@@ -38,6 +38,9 @@ namespace MazeMaker {
             throw new ArgumentException("ID " + ID + " for CellType \"" + name + "\" is already taken by \"" + CellType.FromID(ID).name + "\". CellType IDs must be unique.", "ID");
         }
 
+        // The bitmap is loaded first, so a type whose image fails to load is not registered.
+        bitmap = new System.Drawing.Bitmap(uri);
+
         cellTypeByID[ID] = this;
 
         // A null name falls back to the uri, so ToString and duplicate-ID messages about this type
@@ -46,7 +49,6 @@ namespace MazeMaker {
         this.uri = uri;
         id = ID;
             
-        bitmap = new System.Drawing.Bitmap(uri);
     }
 
     public override string ToString() { return name + " (#" + id + ": " + uri + ")"; }

@@ -353,7 +353,7 @@ namespace MazeMaker
 		void Draw()
 		{
 			// This draws on a fresh Graphics from CreateGraphics rather than on the Paint event's
-			// Graphics, and it is never disposed.
+			// Graphics, and disposes it at the end.
 			Graphics g = panel.CreateGraphics();
 
 			// The pen is centred on the rectangle edge, so offsetting by half its width keeps the
@@ -378,6 +378,7 @@ namespace MazeMaker
 				for (int x = l; x < r; x++)
 					if (cells[x, y] != null) {g.DrawImage(cells[x, y].bitmap,
 						borderWidth + x * cellWidth + panel.AutoScrollPosition.X, borderWidth + y * cellHeight + panel.AutoScrollPosition.Y);}
+			g.Dispose();
 		}
 		void Draw(int x, int y)
 		{
@@ -385,6 +386,7 @@ namespace MazeMaker
 
 			if (cells[x, y] != null) g.DrawImage(cells[x,y].bitmap,
 				borderWidth + x * cellWidth + panel.AutoScrollPosition.X, borderWidth + y * cellHeight + panel.AutoScrollPosition.Y);
+			g.Dispose();
 		}
 
 		public void Save(string filename)
@@ -397,8 +399,8 @@ namespace MazeMaker
 				file.Write(fileTypeVersion);
 				file.Write((Int32)Width);	file.Write((Int32)Height);
 				// Each cell is written as its ID. A null cell, which can occur after Resize with
-				// fillWithDefault false, fails at the cast's member access.
-				Functional.DoEach(cells, delegate(int[] i, System.Array a, ref object r, object[] e) {file.Write(((CellType)a.GetValue(i)).ID);});
+				// fillWithDefault false or a null default, is written as ID zero, which Open reads back as null.
+				Functional.DoEach(cells, delegate(int[] i, System.Array a, ref object r, object[] e) {file.Write(a.GetValue(i) == null ? (byte)0 : ((CellType)a.GetValue(i)).ID);});
 			}
 		}
 		/// <summary>Opens the specified file as the the last saved version of this grid.</summary>
@@ -429,6 +431,8 @@ namespace MazeMaker
 					// EOFInMapDataException leaves a grid of the new size that is only partly
 					// loaded. The Refresh in the finally block still draws it.
 					Resize(newWidth, newHeight, false, false);
+					// A Resize that ran out of memory keeps the old cells, which the data would not fit.
+					if (Width != newWidth || Height != newHeight) throw new UnsupportedDimentionsException(filename);
 					try
 					{
 						try
