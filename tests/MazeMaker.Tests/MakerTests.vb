@@ -1,6 +1,7 @@
 ''' <summary>
-''' The jobs that need no modal dialog, run through MakerClass and the Form1 default instance that
-''' it draws on, as the program joins them. Needs a display (Xvfb).
+''' The jobs, run through MakerClass and the Form1 default instance that it draws on, as the
+''' program joins them; opening a file goes through the form's menu and its dialogs. Needs a
+''' display (Xvfb).
 ''' </summary>
 Public Class MakerTests
     Private ReadOnly form As Form1 = My.MyProject.Forms.Form1
@@ -122,7 +123,7 @@ Public Class MakerTests
 
     <Fact>
     Public Sub OpeningABadFileSaysSoAndKeepsTheMaze()
-        ' The first half of the cells are walls, then a line that is not a number.
+        ' The first 31 columns of cells are walls, then a line that is not a number.
         Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "bad.maz")
         Dim lines As New List(Of String)
         For i As Integer = 0 To 31 * 48 - 1
