@@ -49,7 +49,7 @@ Public Class Form1
     End Sub
 
 
-    Private Sub PictureBox1_MouseClick1(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseClick
+    Private Sub PictureBox1_MouseClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseClick
         If e.Button = Windows.Forms.MouseButtons.Right Then
             maker.WallLine(e)
             PictureBox1.Refresh()
@@ -60,7 +60,7 @@ Public Class Form1
     ''' Handles MouseMove: left-dragging edits the answer line, and a right drag does nothing here,
     ''' so walls change only on a right click.
     ''' </summary>
-    Private Sub PictureBox1_MouseClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseMove
+    Private Sub PictureBox1_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseMove
         If e.Button = Windows.Forms.MouseButtons.Right Then
         ElseIf e.Button = Windows.Forms.MouseButtons.Left Then
             maker.EditAnsLine(e)
