@@ -41,7 +41,7 @@ Public Class BlockClass
         TopLine = True
         BottomLine = True
         ' Status 1 gets no fill in draw, only its standing walls.
-        status = 1
+        status = BlockStatus.Unknown
     End Sub
     Public Function DrawToPos(ByVal _Draw As Integer) As Integer
 
@@ -53,7 +53,7 @@ Public Class BlockClass
         Return _POS
     End Function
     Public Sub draw()
-        If status = 0 Then
+        If status = BlockStatus.None Then
             If Form1.BackGraundStatus = 1 Then
                 ' Source and destination rectangles match, so the background image lines up with
                 ' the grid.
@@ -62,30 +62,30 @@ Public Class BlockClass
                 Form1.g.FillRectangle(Brushes.White, DrawX, DrawY, BLOCKSIZE, BLOCKSIZE)
             End If
         End If
-        If status = 9 Then Form1.g.FillRectangle(Brushes.Black, DrawX, DrawY, BLOCKSIZE, BLOCKSIZE)
-        If status = 3 Then If Form1.TrueLineChangeStatus = 0 Then Form1.g.FillRectangle(Brushes.Blue, DrawX, DrawY, BLOCKSIZE, BLOCKSIZE)
+        If status = BlockStatus.Wall Then Form1.g.FillRectangle(Brushes.Black, DrawX, DrawY, BLOCKSIZE, BLOCKSIZE)
+        If status = BlockStatus.Start Then If Form1.TrueLineChangeStatus = 0 Then Form1.g.FillRectangle(Brushes.Blue, DrawX, DrawY, BLOCKSIZE, BLOCKSIZE)
 
         ' Walls are drawn after the fill so the fill cannot cover them. Open sides of a path cell
         ' are drawn blue so the path looks continuous.
         If LeftLine Then
             Form1.g.DrawLine(Pens.Black, DrawX, DrawY, DrawX, DrawY + BLOCKSIZE)
         Else
-            If status = 3 Then If Form1.TrueLineChangeStatus = 0 Then Form1.g.DrawLine(Pens.Blue, DrawX, DrawY, DrawX, DrawY + BLOCKSIZE)
+            If status = BlockStatus.Start Then If Form1.TrueLineChangeStatus = 0 Then Form1.g.DrawLine(Pens.Blue, DrawX, DrawY, DrawX, DrawY + BLOCKSIZE)
         End If
         If RightLine Then
             Form1.g.DrawLine(Pens.Black, DrawX + BLOCKSIZE, DrawY, DrawX + BLOCKSIZE, DrawY + BLOCKSIZE)
         Else
-            If status = 3 Then If Form1.TrueLineChangeStatus = 0 Then Form1.g.DrawLine(Pens.Blue, DrawX + BLOCKSIZE, DrawY, DrawX + BLOCKSIZE, DrawY + BLOCKSIZE)
+            If status = BlockStatus.Start Then If Form1.TrueLineChangeStatus = 0 Then Form1.g.DrawLine(Pens.Blue, DrawX + BLOCKSIZE, DrawY, DrawX + BLOCKSIZE, DrawY + BLOCKSIZE)
         End If
         If TopLine Then
             Form1.g.DrawLine(Pens.Black, DrawX, DrawY, DrawX + BLOCKSIZE, DrawY)
         Else
-            If status = 3 Then If Form1.TrueLineChangeStatus = 0 Then Form1.g.DrawLine(Pens.Blue, DrawX, DrawY, DrawX + BLOCKSIZE, DrawY)
+            If status = BlockStatus.Start Then If Form1.TrueLineChangeStatus = 0 Then Form1.g.DrawLine(Pens.Blue, DrawX, DrawY, DrawX + BLOCKSIZE, DrawY)
         End If
         If BottomLine Then
             Form1.g.DrawLine(Pens.Black, DrawX, DrawY + BLOCKSIZE, DrawX + BLOCKSIZE, DrawY + BLOCKSIZE)
         Else
-            If status = 3 Then If Form1.TrueLineChangeStatus = 0 Then Form1.g.DrawLine(Pens.Blue, DrawX, DrawY + BLOCKSIZE, DrawX + BLOCKSIZE, DrawY + BLOCKSIZE)
+            If status = BlockStatus.Start Then If Form1.TrueLineChangeStatus = 0 Then Form1.g.DrawLine(Pens.Blue, DrawX, DrawY + BLOCKSIZE, DrawX + BLOCKSIZE, DrawY + BLOCKSIZE)
         End If
     End Sub
 End Class

@@ -140,8 +140,8 @@ Public Class Form1
                 ' Must mirror SaveMaze exactly: 64 x 48 cells with five lines each (status, top,
                 ' bottom, left, right), 3072 cells and 15360 lines, then five lines for ox, oy,
                 ' nx, ny and start.
-                For i As Integer = 0 To 63
-                    For j As Integer = 0 To 47
+                For i As Integer = 0 To MakerClass.XMAX
+                    For j As Integer = 0 To MakerClass.YMAX
                         strLine = sr.ReadLine()
                         ' Each string is converted implicitly to the field's type; text that fails
                         ' to convert, or a missing line, throws, and the Catch says so.
@@ -189,8 +189,8 @@ Public Class Form1
         If res = DialogResult.OK Then
 
             Dim sw As New IO.StreamWriter(SaveFileDialog1.FileName)
-            For i As Integer = 0 To 63
-                For j As Integer = 0 To 47
+            For i As Integer = 0 To MakerClass.XMAX
+                For j As Integer = 0 To MakerClass.YMAX
                     strLine = maker.Block(i, j).status.ToString
                     sw.WriteLine(strLine)
                     strLine = maker.Block(i, j).TopLine.ToString
