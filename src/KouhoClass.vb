@@ -5,7 +5,7 @@ Public Class KouhoClass
     Public Line As New List(Of Integer)
 
     Public Sub New()
-        Dim r, v As Integer
+        Dim r As Integer
         Dim i As Integer
 
         Dim tmpl As New List(Of Integer)
@@ -16,10 +16,8 @@ Public Class KouhoClass
 
         ' The end bound is read once, so four picks run while tmpl shrinks, which shuffles 0 to 3.
         For i = 0 To tmpl.Count - 1
-            v = Nothing
             r = Int(Rnd() * tmpl.Count())
-            v = tmpl.Item(r)
-            Line.Add(v)
+            Line.Add(tmpl.Item(r))
             tmpl.RemoveAt(r)
         Next
 
