@@ -128,7 +128,6 @@ Public Class Form1
         Dim current As MakerClass = maker
         Try
             OpenFileDialog1.InitialDirectory = ".\maze"
-            Dim strLine As String
             Dim res As DialogResult = OpenFileDialog1.ShowDialog()
             If res = DialogResult.OK Then
                 Dim filename As String = OpenFileDialog1.FileName
@@ -142,31 +141,21 @@ Public Class Form1
                 ' nx, ny and start.
                 For i As Integer = 0 To MakerClass.XMAX
                     For j As Integer = 0 To MakerClass.YMAX
-                        strLine = sr.ReadLine()
                         ' Each string is converted implicitly to the field's type; text that fails
                         ' to convert, or a missing line, throws, and the Catch says so.
-                        maker.Block(i, j).status = strLine
-                        strLine = sr.ReadLine()
-                        maker.Block(i, j).TopLine = strLine
-                        strLine = sr.ReadLine()
-                        maker.Block(i, j).BottomLine = strLine
-                        strLine = sr.ReadLine()
-                        maker.Block(i, j).LeftLine = strLine
-                        strLine = sr.ReadLine()
-                        maker.Block(i, j).RightLine = strLine
+                        maker.Block(i, j).status = sr.ReadLine()
+                        maker.Block(i, j).TopLine = sr.ReadLine()
+                        maker.Block(i, j).BottomLine = sr.ReadLine()
+                        maker.Block(i, j).LeftLine = sr.ReadLine()
+                        maker.Block(i, j).RightLine = sr.ReadLine()
                 
                     Next
                 Next
-                strLine = sr.ReadLine()
-                maker.ox = strLine
-                strLine = sr.ReadLine()
-                maker.oy = strLine
-                strLine = sr.ReadLine()
-                maker.nx = strLine
-                strLine = sr.ReadLine()
-                maker.ny = strLine
-                strLine = sr.ReadLine()
-                maker.start = strLine
+                maker.ox = sr.ReadLine()
+                maker.oy = sr.ReadLine()
+                maker.nx = sr.ReadLine()
+                maker.ny = sr.ReadLine()
+                maker.start = sr.ReadLine()
 
                 End Using
             End If
@@ -180,7 +169,6 @@ Public Class Form1
     End Sub
 
     Private Sub SaveMaze_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveMaze.Click
-        Dim strLine As String
         SaveFileDialog1.InitialDirectory = ".\maze"
         SaveFileDialog1.FileName = "sample.maz"
         SaveFileDialog1.Filter = "迷路ファイル|*.maz|すべてのファイル|*.*"
@@ -191,28 +179,18 @@ Public Class Form1
             Dim sw As New IO.StreamWriter(SaveFileDialog1.FileName)
             For i As Integer = 0 To MakerClass.XMAX
                 For j As Integer = 0 To MakerClass.YMAX
-                    strLine = maker.Block(i, j).status.ToString
-                    sw.WriteLine(strLine)
-                    strLine = maker.Block(i, j).TopLine.ToString
-                    sw.WriteLine(strLine)
-                    strLine = maker.Block(i, j).BottomLine.ToString
-                    sw.WriteLine(strLine)
-                    strLine = maker.Block(i, j).LeftLine.ToString
-                    sw.WriteLine(strLine)
-                    strLine = maker.Block(i, j).RightLine.ToString
-                    sw.WriteLine(strLine)
+                    sw.WriteLine(maker.Block(i, j).status)
+                    sw.WriteLine(maker.Block(i, j).TopLine)
+                    sw.WriteLine(maker.Block(i, j).BottomLine)
+                    sw.WriteLine(maker.Block(i, j).LeftLine)
+                    sw.WriteLine(maker.Block(i, j).RightLine)
                 Next
             Next
-            strLine = maker.ox
-            sw.WriteLine(strLine)
-            strLine = maker.oy
-            sw.WriteLine(strLine)
-            strLine = maker.nx
-            sw.WriteLine(strLine)
-            strLine = maker.ny
-            sw.WriteLine(strLine)
-            strLine = maker.start.ToString
-            sw.WriteLine(strLine)
+            sw.WriteLine(maker.ox)
+            sw.WriteLine(maker.oy)
+            sw.WriteLine(maker.nx)
+            sw.WriteLine(maker.ny)
+            sw.WriteLine(maker.start)
             sw.Close()
         End If
 
