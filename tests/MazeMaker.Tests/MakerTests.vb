@@ -1,7 +1,7 @@
 ''' <summary>
 ''' The jobs, run through MakerClass and the Form1 default instance that it draws on, as the
-''' program joins them; opening a file goes through the form's menu and its dialogs. Needs a
-''' display (Xvfb).
+''' program joins them; saving and opening a file go through the form's menu and its dialogs.
+''' Needs a display (Xvfb).
 ''' </summary>
 Public Class MakerTests
     Private ReadOnly form As Form1 = My.MyProject.Forms.Form1
@@ -22,6 +22,20 @@ Public Class MakerTests
             maker.EditAnsLine(At(cells(i), cells(i + 1)))
         Next
     End Sub
+
+    ''' <summary>Clicks the menu item and confirms each dialog and message box that it shows; returns their count.</summary>
+    Private Function Confirming(item As ToolStripMenuItem) As Integer
+        Dim shown As Integer = 0
+        Dim keys As New Timer With {.Interval = 500}
+        AddHandler keys.Tick, Sub()
+                                  shown += 1
+                                  Application.OpenForms(Application.OpenForms.Count - 1).AcceptButton.PerformClick()
+                              End Sub
+        keys.Start()
+        item.PerformClick()
+        keys.Stop()
+        Return shown
+    End Function
 
     Private Function Pixel(x As Integer, y As Integer) As Integer
         Return CType(form.PictureBox1.Image, Bitmap).GetPixel(x * BlockClass.BLOCKSIZE + 6, y * BlockClass.BLOCKSIZE + 6).ToArgb()
@@ -131,21 +145,27 @@ Public Class MakerTests
         Next
         lines.Add("X")
         IO.File.WriteAllLines(file, lines)
-        Dim shown As New List(Of String)
-        ' Confirms the open dialog, then the message box, while each is shown.
-        Dim keys As New Timer With {.Interval = 500}
-        AddHandler keys.Tick, Sub()
-                                  Dim top As Form = Application.OpenForms(Application.OpenForms.Count - 1)
-                                  shown.Add(top.Text)
-                                  top.AcceptButton.PerformClick()
-                              End Sub
         form.OpenFileDialog1.FileName = file
-        keys.Start()
-        form.LoadMaze.PerformClick()
-        keys.Stop()
-        Assert.Equal(2, shown.Count)
+        ' The open dialog, then the message box.
+        Assert.Equal(2, Confirming(form.LoadMaze))
         form.TrueLineChange.PerformClick()
         form.TrueLineChange.PerformClick()
         Assert.Equal(Color.White.ToArgb(), Pixel(1, 1))
+    End Sub
+
+    <Fact>
+    Public Sub SavedMazeOpensWithEachCellInPlace()
+        ' The form's grid is saved, cell (1, 2) is made a wall in the file, and the file is opened.
+        Assert.Equal(1, Confirming(form.SaveMaze))
+        Dim file As String = form.SaveFileDialog1.FileName
+        Dim lines As String() = IO.File.ReadAllLines(file)
+        Assert.Equal(64 * 48 * 5 + 5, lines.Length)
+        lines((1 * 48 + 2) * 5) = "9"
+        IO.File.WriteAllLines(file, lines)
+        form.OpenFileDialog1.FileName = file
+        Assert.Equal(1, Confirming(form.LoadMaze))
+        IO.File.Delete(file)
+        Assert.Equal(Color.Black.ToArgb(), Pixel(1, 2))
+        Assert.Equal(Color.White.ToArgb(), Pixel(2, 1))
     End Sub
 End Class
